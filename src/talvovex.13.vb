@@ -1,9 +1,6 @@
 Partial Public Class talvovex
     Inherits System.Windows.Forms.Form
 #Region "  共通変数   "
-    Dim meian_no, hyouji_y, maisu_coin, maisu_konkai, kaitensu_total, kaitensu_konkai, kaisu_big, kaisu_reg, kingaku_tounyu, kingaku_koukan,
-        kingaku_sa, kingaku_tsuika, totsunyu_maisu, flg_hyouji_brink, flg_title, atari_no, pic_panel_no, rireki_data_no, rireki_grf_no, rireki_hyouji_hyouji_no,
-        rireki_hyouji_page_pointer As Integer
 
 #End Region
 

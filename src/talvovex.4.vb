@@ -1,6 +1,5 @@
 Partial Public Class talvovex
     Inherits System.Windows.Forms.Form
-    Private Declare Auto Function mciSendString Lib "winmm.dll" Alias "mciSendString" (ByVal lpszCommand As String, ByVal lpszReturnString As System.Text.StringBuilder, ByVal cchReturn As Integer, ByVal hwndCallback As IntPtr) As Integer
     Private Sub haraidashi_coin_sound_on()
         ' The coin sound plays only when sound_no is 2.
         If sound_no <> 2 Then
