@@ -1,0 +1,93 @@
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The program's own form, shown as the program shows it, with keys and clicks raised on it as a
+''' user's would be and its game run by its own Timer_control_tick. Private state is read and set
+''' by reflection.
+''' </summary>
+Friend Class SlotForm
+    Inherits Global.talvovex.talvovex
+
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+    Private Shared ReadOnly Shipped As New Dictionary(Of String, Byte())
+    Private Shared thrown As Exception
+
+    ''' <summary>An exception that Windows Forms caught in the form's handlers, or Nothing.</summary>
+    Public Shared Function TakeError() As Exception
+        TakeError = thrown
+        thrown = Nothing
+    End Function
+
+    Shared Sub New()
+        AddHandler Application.ThreadException, Sub(sender, e) thrown = e.Exception
+    End Sub
+
+    ''' <summary>The program's folder, where it reads and writes control.dat and rireki.dat.</summary>
+    Public Shared ReadOnly Property Folder As String
+        Get
+            Return My.Application.Info.DirectoryPath
+        End Get
+    End Property
+
+    ''' <summary>Puts back the data files as shipped, shows the form and stops its timer so only Tick runs the game.</summary>
+    Public Shared Function Start(Optional closeTitle As Boolean = True) As SlotForm
+        For Each fileName In {"control.dat", "rireki.dat"}
+            Dim path = IO.Path.Combine(Folder, fileName)
+            If Not Shipped.ContainsKey(fileName) Then Shipped(fileName) = File.ReadAllBytes(path)
+            File.WriteAllBytes(path, Shipped(fileName))
+        Next
+        Dim form As New SlotForm()
+        form.Show()
+        If thrown IsNot Nothing Then Throw TakeError()
+        form.Field(Of System.Windows.Forms.Timer)("timer_control").Stop()
+        If closeTitle Then form.Key(Keys.Enter)
+        Return form
+    End Function
+
+    Public Sub Key(k As Keys)
+        OnKeyDown(New KeyEventArgs(k))
+        OnKeyUp(New KeyEventArgs(k))
+    End Sub
+
+    Public Sub ClickAt(x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left)
+        OnMouseDown(New MouseEventArgs(button, 1, x, y, 0))
+        OnMouseUp(New MouseEventArgs(button, 1, x, y, 0))
+    End Sub
+
+    Public Sub Tick(Optional times As Integer = 1)
+        For i = 1 To times
+            [Call]("Timer_control_tick", Me, EventArgs.Empty)
+        Next
+    End Sub
+
+    ''' <summary>Ticks every 5 ms until the condition holds; fails after the timeout.</summary>
+    Public Sub TickUntil(condition As Func(Of Boolean), Optional timeoutMs As Integer = 20000)
+        Dim watch = Stopwatch.StartNew()
+        Do Until condition()
+            If watch.ElapsedMilliseconds > timeoutMs Then Throw New TimeoutException("condition not reached")
+            Tick()
+            Thread.Sleep(5)
+        Loop
+    End Sub
+
+    Public Function Field(Of T)(name As String) As T
+        Dim type = GetType(Global.talvovex.talvovex)
+        Dim member As Object = If(CObj(type.GetField(name, Flags)), type.GetProperty(name, Flags))
+        Return CType(member.GetValue(Me), T)
+    End Function
+
+    Public Function Int(name As String) As Integer
+        Return Field(Of Integer)(name)
+    End Function
+
+    Public Sub SetField(name As String, value As Object)
+        GetType(Global.talvovex.talvovex).GetField(name, Flags).SetValue(Me, value)
+    End Sub
+
+    Public Function [Call](name As String, ParamArray args As Object()) As Object
+        Return GetType(Global.talvovex.talvovex).GetMethod(name, Flags).Invoke(Me, args)
+    End Function
+End Class
