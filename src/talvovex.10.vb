@@ -614,7 +614,7 @@ Partial Public Class talvovex
                             If reel_line_jac_flg = 1 Then
                                 reel_line_jac23()
                                 If reel_line_jac_flg = 1 Then
-                                    reel_egara10()
+                                    reel_jac10()
                                     If reel_jac_flg = 1 Then
                                         flg_hazushi = 1
                                         j = 5

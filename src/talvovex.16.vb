@@ -333,10 +333,10 @@ Partial Public Class talvovex
 
         If flg_haraidashi_coin_sound = 1 Then
             flg = 1
-            ' The payout sound stops once no moving payout coin has speed 10.
+            ' The payout sound stops once no moving payout coin has speed 15.
             For i = 1 To 50
                 If flg_coin_yoko(i) = 1 Then
-                    If coin_yoko_speed(i) = 10 Then
+                    If coin_yoko_speed(i) = 15 Then
                         flg = 0
                         i = 50
                     End If

@@ -375,7 +375,7 @@ Partial Public Class talvovex
     ''' </summary>
     Private Sub morning_uchikomi_tsujyou_big()
         Dim loop1 As Integer
-        If (haraidashi_maisu_flg <> 0) Or (flg_coin_haraidashi <> 0) Then
+        If (haraidashi_maisu_flg <> 0) Or (flg_coin_haraidashi <> 0) Or (big_riset_no <> 0) Then
             Exit Sub
         End If
         If reel_start_flg = 0 Then
