@@ -47,9 +47,41 @@ Friend Class SlotForm
         Return form
     End Function
 
+    ''' <summary>Presses a key and holds it for about 100 ms of ticks, as a user's finger would.</summary>
     Public Sub Key(k As Keys)
         OnKeyDown(New KeyEventArgs(k))
+        Hold()
         OnKeyUp(New KeyEventArgs(k))
+    End Sub
+
+    Private Sub Hold()
+        Dim watch = Stopwatch.StartNew()
+        Do While watch.ElapsedMilliseconds < 100
+            Tick()
+            Thread.Sleep(5)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Plays one game as a user would: Space bets (three coins, one in a JAC game), Ctrl starts the
+    ''' reels, and each stop key is pressed when its reel shows the given position; then waits for
+    ''' the payout to end. afterLottery runs once the start lottery has set the game's state.
+    ''' </summary>
+    Public Sub PlayGame(left As Integer, middle As Integer, right As Integer, Optional afterLottery As Action = Nothing, Optional waitPayout As Boolean = True)
+        Dim bet = If(Int("jac_game_flg") = 0, 3, 1)
+        Key(Keys.Space)
+        TickUntil(Function() Int("maisu_tounyu") >= bet)
+        Key(Keys.ControlKey)
+        Dim stops = {Keys.None, Keys.Left, Keys.Down, Keys.Right}
+        Dim targets = {0, left, middle, right}
+        TickUntil(Function() Int("reel_coin_flg") = 0)
+        afterLottery?.Invoke()
+        For reel = 1 To 3
+            Dim r = reel
+            TickUntil(Function() Int("reel_coin_flg") = 0 AndAlso Field(Of Integer())("reel_ichi")(r) = targets(r))
+            Key(stops(r))
+        Next
+        If waitPayout Then TickUntil(Function() Int("game_end_flg") = 1 AndAlso Int("haraidashi_maisu_flg") = 0 AndAlso Int("flg_coin_haraidashi") = 0)
     End Sub
 
     Public Sub ClickAt(x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left)
