@@ -32,13 +32,14 @@ Friend Class SlotForm
         End Get
     End Property
 
-    ''' <summary>Puts back the data files as shipped, shows the form and stops its timer so only Tick runs the game.</summary>
-    Public Shared Function Start(Optional closeTitle As Boolean = True) As SlotForm
+    ''' <summary>Puts back the data files as shipped (then lets prepare change them), shows the form and stops its timer so only Tick runs the game.</summary>
+    Public Shared Function Start(Optional closeTitle As Boolean = True, Optional prepare As Action = Nothing) As SlotForm
         For Each fileName In {"control.dat", "rireki.dat"}
             Dim path = IO.Path.Combine(Folder, fileName)
             If Not Shipped.ContainsKey(fileName) Then Shipped(fileName) = File.ReadAllBytes(path)
             File.WriteAllBytes(path, Shipped(fileName))
         Next
+        prepare?.Invoke()
         Dim form As New SlotForm()
         form.Show()
         If thrown IsNot Nothing Then Throw TakeError()
@@ -86,7 +87,23 @@ Friend Class SlotForm
 
     Public Sub ClickAt(x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left)
         OnMouseDown(New MouseEventArgs(button, 1, x, y, 0))
+        Hold()
         OnMouseUp(New MouseEventArgs(button, 1, x, y, 0))
+    End Sub
+
+    ''' <summary>Clicks the middle of hit rectangle n as the program lays it out (window_x1/x2/y1/y2).</summary>
+    Public Sub ClickRect(n As Integer)
+        Dim y = Field(Of Integer())("window_y1")(n) + Field(Of Integer())("window_y2")(n)
+        ClickAt((Field(Of Integer())("window_x1")(n) + Field(Of Integer())("window_x2")(n)) \ 2, y \ 2 + Int("hyouji_y_rate"))
+    End Sub
+
+    ''' <summary>Writes a history file of the given number of rows in the program's format.</summary>
+    Public Shared Sub WriteHistory(rows As Integer)
+        Dim lines As New List(Of String) From {Str(rows)}
+        For row = 1 To rows
+            lines.AddRange(Enumerable.Range(1, 20).Select(Function(column) Str(row * 100 + column)))
+        Next
+        File.WriteAllLines(IO.Path.Combine(Folder, "rireki.dat"), lines)
     End Sub
 
     Public Sub Tick(Optional times As Integer = 1)
