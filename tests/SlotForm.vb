@@ -12,7 +12,6 @@ Friend Class SlotForm
     Inherits Global.talvovex.talvovex
 
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-    Private Shared ReadOnly Shipped As New Dictionary(Of String, Byte())
     Private Shared thrown As Exception
 
     ''' <summary>An exception that Windows Forms caught in the form's handlers, or Nothing.</summary>
@@ -34,11 +33,7 @@ Friend Class SlotForm
 
     ''' <summary>Puts back the data files as shipped (then lets prepare change them), shows the form and stops its timer so only Tick runs the game.</summary>
     Public Shared Function Start(Optional closeTitle As Boolean = True, Optional prepare As Action = Nothing) As SlotForm
-        For Each fileName In {"control.dat", "rireki.dat"}
-            Dim path = IO.Path.Combine(Folder, fileName)
-            If Not Shipped.ContainsKey(fileName) Then Shipped(fileName) = File.ReadAllBytes(path)
-            File.WriteAllBytes(path, Shipped(fileName))
-        Next
+        RestoreShipped(Folder)
         prepare?.Invoke()
         Dim form As New SlotForm()
         form.Show()
@@ -49,6 +44,13 @@ Friend Class SlotForm
     End Function
 
     ''' <summary>Presses a key and holds it for about 100 ms of ticks, as a user's finger would.</summary>
+    ''' <summary>Puts control.dat and rireki.dat into dir as the program ships them (the build copies them into shipped/).</summary>
+    Public Shared Sub RestoreShipped(dir As String)
+        For Each fileName In {"control.dat", "rireki.dat"}
+            File.Copy(IO.Path.Combine(Folder, "shipped", fileName), IO.Path.Combine(dir, fileName), True)
+        Next
+    End Sub
+
     Public Sub Key(k As Keys)
         OnKeyDown(New KeyEventArgs(k))
         Hold()
@@ -98,12 +100,12 @@ Friend Class SlotForm
     End Sub
 
     ''' <summary>Writes a history file of the given number of rows in the program's format.</summary>
-    Public Shared Sub WriteHistory(rows As Integer)
+    Public Shared Sub WriteHistory(rows As Integer, Optional dir As String = Nothing)
         Dim lines As New List(Of String) From {Str(rows)}
         For row = 1 To rows
             lines.AddRange(Enumerable.Range(1, 20).Select(Function(column) Str(row * 100 + column)))
         Next
-        File.WriteAllLines(IO.Path.Combine(Folder, "rireki.dat"), lines)
+        File.WriteAllLines(IO.Path.Combine(If(dir, Folder), "rireki.dat"), lines)
     End Sub
 
     Public Sub Tick(Optional times As Integer = 1)
