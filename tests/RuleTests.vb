@@ -148,4 +148,64 @@ Public Class RuleTests
             Assert.Equal({0, 0, 0}, {form.Int("maisu_tounyu"), form.Int("coin_cnt"), form.Int("reel_start_flg")})
         End Using
     End Sub
+    <Fact>
+    Public Sub DataSet_OutOfRangeValuesInControlDatFallBack()
+        Dim lines = File.ReadAllLines(Path.Combine(SlotForm.Folder, "shipped", "control.dat"))
+        Dim slot = Sub(n As Integer, value As String) lines(n - 1) = value
+        slot(2, "-1") : slot(4, "-5") : slot(5, "abc") : slot(9, "9") : slot(11, "0") : slot(12, "5")
+        slot(15, "7") : slot(18, "30") : slot(19, "0") : slot(20, "21") : slot(27, "2") : slot(37, "3")
+        slot(39, "70000") : slot(62, "16") : slot(83, "3") : slot(87, "1000") : slot(89, "5.56") : slot(92, "4") : slot(82, "1")
+        Using form = SlotForm.Start(prepare:=Sub() File.WriteAllLines(Path.Combine(SlotForm.Folder, "control.dat"), lines))
+            Assert.Equal({0, -5, 0, 3, 1, 0, 1}, {"maisu_in", "maisu_coin", "kaitensu_total", "settei", "maisu_tenjyou", "bonus_uma_no", "hyouji_no"}.Select(AddressOf form.Int))
+            Assert.Equal({0, 1, 1, 21}, form.Field(Of Integer())("reel_ichi"))
+            Assert.Equal({1, 0, 13913, 0, 0, 0, 0, 1}, {"flg_scroll", "sound_no", "rnd_su", "penalty_1mai_cnt", "window_size_no", "kingaku_amari", "auto_no", "jac_game_end_flg"}.Select(AddressOf form.Int))
+            Assert.Equal(5.6, form.Field(Of Double)("kingaku_koukanritsu"))
+            slot(89, "9")
+            File.WriteAllLines(Path.Combine(SlotForm.Folder, "control.dat"), lines)
+            form.Key(Keys.F7)
+            form.Key(Keys.Enter)
+            Assert.Equal(5.0, form.Field(Of Double)("kingaku_koukanritsu"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub History_FileRoundTripKeepsEveryRowAndColumn()
+        Dim file = Path.Combine(SlotForm.Folder, "rireki.dat")
+        Using form = SlotForm.Start(prepare:=Sub() SlotForm.WriteHistory(25))
+            Dim written = IO.File.ReadAllBytes(file)
+            Dim table = CType(form.Field(Of String(,))("rireki_hyouji_table").Clone(), String(,))
+            Assert.Equal(" 2520", table(25, 20))
+            form.Call("rireki_file_save")
+            Assert.Equal(written, IO.File.ReadAllBytes(file))
+            form.Call("rireki_hyouji_clear")
+            form.Call("rireki_file_load")
+            Assert.Equal(25, form.Int("rireki_hyouji_cnt"))
+            Assert.Equal(table, form.Field(Of String(,))("rireki_hyouji_table"))
+            form.Call("rireki_hyouji_clear")
+            form.Call("rireki_file_save")
+            Assert.Equal({" 0"}, IO.File.ReadAllLines(file))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HistoryPages_PointerStartsOnTheLastPage_PagingWrapsOnlyInTheTable()
+        Using form = SlotForm.Start()
+            For Each pair In {({0, 1}), ({20, 1}), ({21, 21}), ({40, 21}), ({45, 41})}
+                form.SetField("rireki_hyouji_cnt", pair(0))
+                form.Call("data_grf_sub")
+                Assert.Equal(pair(1), form.Int("rireki_hyouji_page_pointer"))
+            Next
+            form.SetField("rireki_hyouji_hyouji_no", 2)
+            form.Call("rireki_hyouji_jigamen")
+            form.Call("rireki_hyouji_zengamen")
+            Assert.Equal(41, form.Int("rireki_hyouji_page_pointer"))
+            form.SetField("rireki_hyouji_hyouji_no", 1)
+            form.SetField("rireki_hyouji_cnt", 0)
+            form.SetField("rireki_hyouji_page_pointer", 1)
+            form.Call("rireki_hyouji_zengamen")
+            Assert.Equal(1, form.Int("rireki_hyouji_page_pointer"))
+            form.Call("rireki_hyouji_jigamen")
+            Assert.Equal(1, form.Int("rireki_hyouji_page_pointer"))
+        End Using
+    End Sub
 End Class
