@@ -1,6 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-
 ''' <summary>Job 10: Help (F2) → "VER.確認" against the version-server stand-in on 127.0.0.1, reached through the proxy setting.</summary>
 Public Class HelpTests
     <Fact>

@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports System.Threading
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -43,7 +40,6 @@ Friend Class SlotForm
         Return form
     End Function
 
-    ''' <summary>Presses a key and holds it for about 100 ms of ticks, as a user's finger would.</summary>
     ''' <summary>Puts control.dat and rireki.dat into dir as the program ships them (the build copies them into shipped/).</summary>
     Public Shared Sub RestoreShipped(dir As String)
         For Each fileName In {"control.dat", "rireki.dat"}
@@ -51,6 +47,7 @@ Friend Class SlotForm
         Next
     End Sub
 
+    ''' <summary>Presses a key and holds it for about 100 ms of ticks, as a user's finger would.</summary>
     Public Sub Key(k As Keys)
         OnKeyDown(New KeyEventArgs(k))
         Hold()
@@ -103,7 +100,8 @@ Friend Class SlotForm
     Public Shared Sub WriteHistory(rows As Integer, Optional dir As String = Nothing)
         Dim lines As New List(Of String) From {Str(rows)}
         For row = 1 To rows
-            lines.AddRange(Enumerable.Range(1, 20).Select(Function(column) Str(row * 100 + column)))
+            Dim first = row * 100
+            lines.AddRange(Enumerable.Range(1, 20).Select(Function(column) Str(first + column)))
         Next
         File.WriteAllLines(IO.Path.Combine(If(dir, Folder), "rireki.dat"), lines)
     End Sub
