@@ -1,4 +1,4 @@
-''' <summary>Jobs 9 and 12-19 of JOBS.md, each driven through the form as a user drives it.</summary>
+''' <summary>The panel jobs (menu, internal state, history table, graphs, save, load, clear, settings, reset), each driven through the form as a user drives it.</summary>
 Public Class PanelTests
     <Fact>
     Public Sub Menu_OpensByF1OrRightClick_ArrowsAndEnterChoose_MatrixClickSetsOption()
@@ -78,7 +78,7 @@ Public Class PanelTests
 
     <Fact>
     Public Sub SaveClearLoad_F6WritesTheFiles_F8Clears_F7ReadsThemBack()
-        Using form = SlotForm.Start()
+        Using form = SlotForm.Start(prepare:=Sub() SlotForm.WriteHistory(2))
             form.PlayGame(8, 13, 1, Sub() form.Key(Keys.L))
             Dim coins = form.Int("maisu_coin")
             Dim control = IO.Path.Combine(SlotForm.Folder, "control.dat")
@@ -103,7 +103,7 @@ Public Class PanelTests
 
             form.Key(Keys.F7)
             form.Key(Keys.Enter)
-            Assert.Equal({1, coins}, {form.Int("kaitensu_total"), form.Int("maisu_coin")})
+            Assert.Equal({1, coins, 2}, {form.Int("kaitensu_total"), form.Int("maisu_coin"), form.Int("rireki_hyouji_cnt")})
         End Using
     End Sub
 
@@ -121,10 +121,12 @@ Public Class PanelTests
             Assert.Equal(1, form.Int("settei"))
             form.Key(Keys.Enter)
             Assert.Equal(2, form.Int("settei"))
+            form.SetField("maisu_tenjyou", 0)
             form.Key(Keys.Right)
             form.Key(Keys.Enter)
             form.TickUntil(Function() form.Int("riset_no") = 0)
             Assert.Equal({9, 5, 2}, {form.Int("pic_panel_no"), form.Int("msg_no"), form.Int("settei")})
+            Assert.NotEqual(0, form.Int("maisu_tenjyou"))
             Assert.Equal(" 2", form.Field(Of String())("save_table")(9))
         End Using
     End Sub

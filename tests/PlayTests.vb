@@ -1,4 +1,4 @@
-''' <summary>Jobs 2-8, 21 and 22 of JOBS.md, and the payout sound, each driven through the form as a user drives it.</summary>
+''' <summary>The play jobs (title, coins, start, stops, payout with its sound, bonus games, auto play, window size, display options), each driven through the form as a user drives it.</summary>
 Public Class PlayTests
     <Fact>
     Public Sub Title_AnyKeyOnlyClosesIt()

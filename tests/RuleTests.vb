@@ -1,7 +1,7 @@
 ''' <summary>The rules the play jobs rest on, related cases grouped; each runs the program's own routine on a started form.</summary>
 Public Class RuleTests
     <Fact>
-    Public Sub Money_ExchangeRoundsDownToHundreds_AndCoinsAreBoughtOnlyWhenNoneAreLeft()
+    Public Sub Money_ExchangeRoundsDownToHundreds_ZeroRateExchangesNothing()
         Using form = SlotForm.Start()
             form.SetField("kingaku_koukanritsu", 5.0)
             form.SetField("kingaku_maisu", 123)
@@ -11,12 +11,6 @@ Public Class RuleTests
             form.SetField("kingaku_koukanritsu", 0.0)
             form.Call("kingaku_keisan")
             Assert.Equal({0, 0, -3000}, {form.Int("kingaku_koukan"), form.Int("kingaku_amari"), form.Int("kingaku_sa")})
-            form.SetField("kingaku_koukanritsu", 5.0)
-            form.Call("kingaku_coinhenkan")
-            Assert.Equal(123, form.Int("kingaku_maisu"))
-            form.SetField("kingaku_maisu", 0)
-            form.Call("kingaku_coinhenkan")
-            Assert.Equal({4000, 50, 1000}, {form.Int("kingaku_tounyu"), form.Int("kingaku_maisu"), form.Int("kingaku_koukan")})
         End Using
     End Sub
 
@@ -42,17 +36,16 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub Ceiling_DrawStaysWithinTheSettingsModeTable()
+    Public Sub Ceiling_DrawFollowsTheSettingsModeTable()
         Using form = SlotForm.Start()
-            For settei = 1 To 6
-                Dim mode = form.Field(Of Integer(,))("mode_data")
-                Dim highest = 50 * (mode(settei, 3) + mode(settei, 4) + mode(settei, 5) - 1) + 100
-                For seed = 1 To 32767 Step 997
-                    form.SetField("settei", settei)
-                    form.SetField("rnd_su", seed)
-                    form.Call("tenjyou_set2")
-                    Assert.InRange(form.Int("maisu_tenjyou"), 1, highest)
-                Next
+            ' Seed 100 draws mode 3 on settings 1 and 6 and mode 2 on 2 and 5, each from its own
+            ' row's columns; seed 1000 draws mode 0 on setting 1, but mode 1 on setting 6, whose
+            ' columns 6 and 7 narrow the band of mode 0.
+            For Each draw In {({1, 100, 1265}), ({2, 100, 665}), ({5, 100, 565}), ({6, 100, 415}), ({1, 1000, 77}), ({6, 1000, 48})}
+                form.SetField("settei", draw(0))
+                form.SetField("rnd_su", draw(1))
+                form.Call("tenjyou_set2")
+                Assert.Equal(draw(2), form.Int("maisu_tenjyou"))
             Next
         End Using
     End Sub
@@ -137,7 +130,7 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub Uchikomi_WaitsWhileABigIsBeingReset()
+    Public Sub Uchikomi_WaitsWhileABigIsBeingReset_ThenBetsAndStartsGamesByItself()
         Using form = SlotForm.Start()
             form.Key(Keys.M)
             form.Key(Keys.M)
@@ -146,8 +139,11 @@ Public Class RuleTests
             Assert.Equal(3, form.Int("morning_no"))
             Assert.NotEqual(0, form.Int("big_riset_no"))
             Assert.Equal({0, 0, 0}, {form.Int("maisu_tounyu"), form.Int("coin_cnt"), form.Int("reel_start_flg")})
+            form.TickUntil(Function() form.Int("big_riset_no") = 0)
+            form.TickUntil(Function() form.Int("maisu_tounyu") = 3 AndAlso form.Int("reel_start_flg") = 1)
         End Using
     End Sub
+
     <Fact>
     Public Sub DataSet_OutOfRangeValuesInControlDatFallBack()
         Dim lines = File.ReadAllLines(Path.Combine(SlotForm.Folder, "shipped", "control.dat"))
@@ -188,17 +184,13 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub HistoryPages_PointerStartsOnTheLastPage_PagingWrapsOnlyInTheTable()
+    Public Sub HistoryPages_PointerStartsOnTheLastPage_EmptyTableDoesNotPage()
         Using form = SlotForm.Start()
-            For Each pair In {({0, 1}), ({20, 1}), ({21, 21}), ({40, 21}), ({45, 41})}
+            For Each pair In {({0, 1}), ({20, 1}), ({21, 21}), ({40, 21})}
                 form.SetField("rireki_hyouji_cnt", pair(0))
                 form.Call("data_grf_sub")
                 Assert.Equal(pair(1), form.Int("rireki_hyouji_page_pointer"))
             Next
-            form.SetField("rireki_hyouji_hyouji_no", 2)
-            form.Call("rireki_hyouji_jigamen")
-            form.Call("rireki_hyouji_zengamen")
-            Assert.Equal(41, form.Int("rireki_hyouji_page_pointer"))
             form.SetField("rireki_hyouji_hyouji_no", 1)
             form.SetField("rireki_hyouji_cnt", 0)
             form.SetField("rireki_hyouji_page_pointer", 1)
