@@ -1,21 +1,27 @@
 ''' <summary>
-''' Jobs 20 and 23: both end the process (syuryou calls End), so the built program runs as a child
-''' process in a copy of its folder on the test's display, and xdotool sends the keys.
+''' Initialise (F12) and exit: both end the process (syuryou calls End), so the built program runs
+''' as a child process in a copy of its folder on the test's display, and xdotool sends the keys.
 ''' </summary>
 Public Class ExitTests
     Implements IDisposable
 
     Private Shared ReadOnly Started As New List(Of Process)
+    Private Shared ReadOnly Copies As New List(Of String)
 
-    ''' <summary>A program left running by a failed test is ended, so it cannot take the next test's keys.</summary>
+    ''' <summary>A program left running by a failed test is ended, so it cannot take the next test's keys; then its folder is deleted.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each program In Started
             Try
                 program.Kill()
+                program.WaitForExit()
             Catch ended As InvalidOperationException
             End Try
         Next
         Started.Clear()
+        For Each folder In Copies
+            Directory.Delete(folder, True)
+        Next
+        Copies.Clear()
     End Sub
 
     <Fact>
@@ -43,6 +49,7 @@ Public Class ExitTests
         Dim control = Path.Combine(dir, "control.dat")
         Dim shipped = File.ReadAllBytes(control)
         Dim window As String = Nothing
+        Dim firstDay = CStr(Date.Today)
         Using program = Launch(dir, window)
             SendKeys(window, "space", "Escape", "Right", "Right", "Return")
             Assert.False(program.WaitForExit(1500))
@@ -56,7 +63,7 @@ Public Class ExitTests
         End Using
         Dim saved = File.ReadAllLines(control)
         Assert.Equal(1000, saved.Length)
-        Assert.Equal(CStr(Date.Today), saved(15))
+        Assert.Contains(saved(15), {firstDay, CStr(Date.Today)})
     End Sub
 
     <Fact>
@@ -71,6 +78,7 @@ Public Class ExitTests
     Private Shared Function CopyProgram() As String
         Dim dir = Path.Combine(Path.GetTempPath(), "talvovex-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
+        Copies.Add(dir)
         For Each file In Directory.GetFiles(SlotForm.Folder)
             IO.File.Copy(file, Path.Combine(dir, Path.GetFileName(file)))
         Next
@@ -78,16 +86,24 @@ Public Class ExitTests
         Return dir
     End Function
 
-    ''' <summary>Starts the program in dir and waits for its window: a window of its title that was not there before.</summary>
+    ''' <summary>
+    ''' Starts the program in dir and waits for its window: a window of its title that was not there
+    ''' before. Mono on this host fails to open the X display about one start in twenty or thirty, so
+    ''' a start that shows no window is made once more.
+    ''' </summary>
     Private Shared Function Launch(dir As String, ByRef window As String) As Process
-        Dim before = Windows()
-        Launch = Process.Start(New ProcessStartInfo("mono", "talvovex.exe") With {.WorkingDirectory = dir, .UseShellExecute = False})
-        Started.Add(Launch)
-        Dim watch = Stopwatch.StartNew()
-        Do
-            Threading.Thread.Sleep(500)
-            window = Windows().Except(before).FirstOrDefault()
-        Loop While window Is Nothing AndAlso watch.ElapsedMilliseconds < 30000
+        For attempt = 1 To 2
+            Dim before = Windows()
+            Launch = Process.Start(New ProcessStartInfo("mono", "talvovex.exe") With {.WorkingDirectory = dir, .UseShellExecute = False})
+            Started.Add(Launch)
+            Dim watch = Stopwatch.StartNew()
+            Do
+                Threading.Thread.Sleep(500)
+                window = Windows().Except(before).FirstOrDefault()
+            Loop While window Is Nothing AndAlso Not Launch.HasExited AndAlso watch.ElapsedMilliseconds < 30000
+            If window IsNot Nothing Then Exit For
+            If Not Launch.HasExited Then Launch.Kill()
+        Next
         Assert.NotNull(window)
         Threading.Thread.Sleep(1000)
     End Function

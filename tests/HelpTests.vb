@@ -1,5 +1,14 @@
-''' <summary>Job 10: Help (F2) → "VER.確認" against the version-server stand-in on 127.0.0.1, reached through the proxy setting.</summary>
+''' <summary>Help and version check: Help (F2) → "VER.確認" against the version-server stand-in on 127.0.0.1, reached through the proxy setting.</summary>
 Public Class HelpTests
+    Implements IDisposable
+
+    Private ReadOnly oldProxy As IWebProxy = WebRequest.DefaultWebProxy
+
+    ''' <summary>The proxy setting is the whole test process's: the one from before the test is put back.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        WebRequest.DefaultWebProxy = oldProxy
+    End Sub
+
     <Fact>
     Public Sub VersionCheck_SameVersion_NewerVersion_NoServer()
         Dim free As New TcpListener(IPAddress.Loopback, 0)
