@@ -26,7 +26,7 @@ Partial Public Class talvovex
         flg_koyaku = 0
 
         For i = 1 To 4
-            reel_ichi_yotei(reel_no) = reel_ichi_yotei(reel_no) + i
+            reel_ichi_yotei(reel_no) = reel_ichi(reel_no) + i
             If reel_ichi_yotei(reel_no) > 21 Then
                 reel_ichi_yotei(reel_no) = reel_ichi_yotei(reel_no) - 21
             End If

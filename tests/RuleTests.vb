@@ -111,10 +111,12 @@ Public Class RuleTests
 
     ''' <summary>
     ''' In a BIG game (state 4) reel 1 stopped last checks the JAC line before the cherry: a cherry
-    ''' reachable at 4/1/1 is reported whatever reel_jac_flg an earlier check left behind.
+    ''' reachable at 4/1/1 is reported whatever reel_jac_flg an earlier check left behind. The JAC
+    ''' check tries the next four stops of the reel from where it stands, so at 1/1/2 it finds the
+    ''' JAC that lines up within reel 1's next four stops.
     ''' </summary>
     <Fact>
-    Public Sub ReelControl_CherryCheckReadsItsOwnJacLineCheck()
+    Public Sub ReelControl_CherryCheckReadsItsOwnJacLineCheck_JacCheckTriesTheNextFourStops()
         Using form = SlotForm.Start()
             For Each leftOver In {0, 1}
                 Dim ichi = form.Field(Of Integer())("reel_ichi")
@@ -126,6 +128,11 @@ Public Class RuleTests
                 form.Call("reel1_cherry_check2_sub")
                 Assert.Equal(1, form.Int("flg_koyaku"))
             Next
+            Dim stops = form.Field(Of Integer())("reel_ichi")
+            stops(1) = 1 : stops(2) = 1 : stops(3) = 2
+            form.Field(Of Integer())("reel_ichi_yotei")(1) = 1
+            form.Call("reel_jacin_check_sub")
+            Assert.Equal(1, form.Int("flg_koyaku"))
         End Using
     End Sub
 
