@@ -650,6 +650,9 @@ Partial Public Class talvovex
         ' power off, both images are 16.
         gra.DrawImage(bitmap_pic(27), panel_x + 28, panel_y + 197, 32, 20)
         gra.DrawImage(bitmap_pic(26), panel_x + 28, panel_y + 197, 32, 20)
+        For i As Integer = 1 To 27
+            If bitmap_pic(i) IsNot Nothing Then bitmap_pic(i).Dispose()
+        Next
 
         'クレジット投入口
         gra.DrawImage(bitmap_coin_tounyu(panel_no, meian_no), panel_x + 355, panel_y + 223 - 22, 120, 51)
@@ -680,6 +683,8 @@ Partial Public Class talvovex
         For i As Integer = 1 To 5
             gra.DrawLine(pen, panel_x + line_xy(i, 1), panel_y + line_xy(i, 2), panel_x + line_xy(i, 3), panel_y + line_xy(i, 4))
         Next
+        myPen_cyan.Dispose()
+        myPen_green.Dispose()
 
         For i As Integer = 1 To 3
             gra.DrawImage(bitmap_stop_button(1, stop_button_cnt(i), meian_no), panel_x + stop_button(i), panel_y + 263, 48, 49)
