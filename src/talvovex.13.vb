@@ -98,6 +98,7 @@ Partial Public Class talvovex
                 If Val(rireki_hyouji_table(iii, 6)) >= 1 And Val(rireki_hyouji_table(iii, 6)) <= 2 Then
                     btm = New Bitmap(bitmap_rireki_egara(Val(rireki_hyouji_table(iii, 6)), meian_no))
                     mybuffer.DrawImage(btm, 48, ((i + 3) * 12) + 10 + hyouji_y, 14, 11)
+                    btm.Dispose()
                 End If
                 If Val(rireki_hyouji_table(iii, 2)) < 0 Then
                     buf_color = Brushes.Red
@@ -193,7 +194,7 @@ Partial Public Class talvovex
             buf_str = buf_int.ToString("#,0")
             mybuffer.DrawString(Strings.Right(Space(9) & buf_str, 9), font_9, buf_color, 125, 299 + hyouji_y)
         Else
-            If maisu_coin < 0 Then
+            If totsunyu_maisu < 0 Then
                 buf_color = Brushes.Red
             Else
                 buf_color = Brushes.White

@@ -72,6 +72,7 @@ Partial Public Class talvovex
             line_y2 = CInt(totsunyu_kingaku * line_y_dot_rate) * -1 + 150
         End If
         bufGrf.DrawLine(myPenG, line_x1, line_y1 + hyouji_y, line_x2, line_y2 + hyouji_y)
+        myPenG.Dispose()
 
         For i = 1 To rireki_hyouji_cnt
             line_x3 = CInt(Val(rireki_hyouji_table(i, 4)) * line_x_dot_rate) + 100

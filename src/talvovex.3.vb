@@ -241,6 +241,7 @@ Partial Public Class talvovex
                 ' The offset makes the 100 × 50 tray show panel pixels x 275 to 374 and y 871 to
                 ' 920.
                 graphics_tmp9.DrawImage(bitmap_panel(a, b), -275, -871, x_size_b, y_size_b)
+                graphics_tmp9.Dispose()
 
             Next
         Next

@@ -282,7 +282,12 @@ Partial Public Class talvovex
     Private Sub window_buffer_set()
         currentContext = BufferedGraphicsManager.Current
 
-        myBuffer = currentContext.Allocate(CreateGraphics(), DisplayRectangle)
+        If myBuffer IsNot Nothing Then
+            myBuffer.Dispose()
+            myBuffer_graphics.Dispose()
+        End If
+        myBuffer_graphics = CreateGraphics()
+        myBuffer = currentContext.Allocate(myBuffer_graphics, DisplayRectangle)
         myBuffer.Graphics.Clear(Color.Black)
 
         With mybuffer_temp2
@@ -508,8 +513,8 @@ Partial Public Class talvovex
         ' on every call.
         rnd_su = rnd_su And &H7FFF
         ' This scales the seed onto rnd_range + 1 steps: seed 25900 with rnd_range 5 gives
-        ' floor(25900 * 6 / 32767) = 4.
-        rnd_su_shiyou = Math.Floor(rnd_su * (rnd_range + 1) / 32767)
+        ' floor(25900 * 6 / 32768) = 4.
+        rnd_su_shiyou = Math.Floor(rnd_su * (rnd_range + 1) / 32768)
     End Sub
 
     Private Sub file_set()

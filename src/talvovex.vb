@@ -8,6 +8,8 @@ Partial Public Class talvovex
     'buffer
     Dim currentContext As BufferedGraphicsContext
     Dim myBuffer As BufferedGraphics
+    ''' <summary>The window's Graphics that myBuffer renders to; it is replaced together with myBuffer.</summary>
+    Dim myBuffer_graphics As Graphics
     ''' <summary>
     ''' Width and height equal window_size (602) and window_size_y(1) (980) set at startup.
     ''' Format32bppRgb stores no alpha, so whatever is drawn here ends up opaque.
