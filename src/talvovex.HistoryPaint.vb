@@ -289,10 +289,9 @@ Partial Public Class talvovex
         Dim mybuffer As System.Drawing.Graphics
         ' Indices 1 to 3 match the three graph buttons, and mousemove_pic_panel_no22 must stay
         ' within 0 to 3.
-        Dim rireki_tounyu_color(3) As System.Drawing.Brush, buf_color As System.Drawing.Brush
+        Dim rireki_tounyu_color(3) As System.Drawing.Brush
         Dim i As Integer
         Dim str As String, buf_int As Integer
-        Dim btm As System.Drawing.Bitmap
 
         mybuffer = mybuffer_temp2
         grf_initial_coin()

@@ -698,13 +698,11 @@ Partial Public Class talvovex
     Private Sub tenjyou_set2()
 
         Dim baaisu_1 As Integer
-        Dim baaisu_shiki_1 As Integer
         Dim baaisu_2 As Integer
         Dim baaisu_shiki_2 As Integer
         Dim baaisu_3 As Integer
         Dim baaisu_shiki_3 As Integer
         Dim baaisu_4 As Integer
-        Dim baaisu_shiki_4 As Integer
         Dim tenjyou_mode As Integer
 
         ' With mode_data columns 6 and 7 at 2 and 3: baaisu_1 = (19 - 2 - 3) * 6 = 84,

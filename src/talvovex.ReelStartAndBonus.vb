@@ -3,8 +3,6 @@ Partial Public Class talvovex
 
 
     Private Sub led_hyouji_stop_sub()
-        Dim buf_sw As Integer
-
         For i = 1 To 3
             ' Int(reel_pointer / 44) + 1 = 19 holds for pointers 792 to 835, e.g. 800 / 44 =
             ' 18.18, and 18 + 1 = 19. The flag latches once per spin because reel_start_sub clears
