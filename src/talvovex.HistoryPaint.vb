@@ -1,9 +1,5 @@
 Partial Public Class talvovex
     Inherits System.Windows.Forms.Form
-#Region "  共通変数   "
-
-#End Region
-
 
 #Region "   描画      "
     Private Sub pic_panel_Paint_title()

@@ -3,31 +3,6 @@ Imports System.Text
 
 Partial Public Class talvovex
     Inherits Form
-#Region "変数"
-    'TalvoVex
-
-    '　マウス座標
-
-    '表示項目(Mouse)
-
-    'インターネット
-    'TalvoVex
-    '　ウィンドウNo
-
-    '履歴'
-
-    '流れ等
-
-    '　コイン払い出し
-
-    '　マス目配置
-
-    '　ウィンドウ位置
-
-    'マウス移動
-
-#End Region
-
 #Region "talvovex_KeyDown"
 
 #Region "pic_panel_no8"

@@ -1,21 +1,9 @@
 Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
-Imports System.Environment
-Imports System.Runtime.InteropServices
 
 Partial Public Class talvovex
     Inherits System.Windows.Forms.Form
-#Disable Warning IDE1006 ' 命名スタイル
-
-#Enable Warning IDE1006 ' 命名スタイル
-
-#Disable Warning IDE1006 ' 命名スタイル
-#Enable Warning IDE1006 ' 命名スタイル
-#Disable Warning IDE1006 ' 命名スタイル
-#Enable Warning IDE1006 ' 命名スタイル
-
-#Enable Warning IDE1006 ' 命名スタイル
 
     'メニュー画面
     Private Sub pic_panel_Paint_panel_no_4()
