@@ -481,21 +481,21 @@ Partial Public Class talvovex
         ' actions.
         Select Case pic_panel_no
             Case 1
-                Call talvovex_keydown_pic_penel_no1()
+                Call talvovex_keydown_pic_panel_no1()
             Case 2
-                Call talvovex_keydown_pic_penel_no2()
+                Call talvovex_keydown_pic_panel_no2()
             Case 3
-                Call talvovex_keydown_pic_penel_no3()
+                Call talvovex_keydown_pic_panel_no3()
             Case 4
-                Call talvovex_keydown_pic_penel_no4()
+                Call talvovex_keydown_pic_panel_no4()
             Case 5
-                Call talvovex_keydown_pic_penel_no5()
+                Call talvovex_keydown_pic_panel_no5()
             Case 6
-                Call talvovex_keydown_pic_penel_no6()
+                Call talvovex_keydown_pic_panel_no6()
             Case 7
-                Call talvovex_keydown_pic_penel_no7()
+                Call talvovex_keydown_pic_panel_no7()
             Case 8
-                Call talvovex_keydown_pic_penel_no8()
+                Call talvovex_keydown_pic_panel_no8()
         End Select
     End Sub
     Private Sub talvovex_roll_down()
@@ -710,7 +710,7 @@ Partial Public Class talvovex
                 Call syushikingaku_hyouji()
         End Select
     End Sub
-    Private Sub talvovex_keydown_pic_penel_no1()
+    Private Sub talvovex_keydown_pic_panel_no1()
         Call sentaku_sub(talvovex_key)
         Select Case talvovex_key
             Case Keys.Space
@@ -809,7 +809,7 @@ Partial Public Class talvovex
             Case Else
         End Select
     End Sub
-    Private Sub talvovex_keydown_pic_penel_no2()
+    Private Sub talvovex_keydown_pic_panel_no2()
         Call sentaku_sub(talvovex_key)
         Select Case rireki_hyouji_hyouji_no
             Case 1
@@ -898,7 +898,7 @@ Partial Public Class talvovex
             Case Else
         End Select
     End Sub
-    Private Sub talvovex_keydown_pic_penel_no3()
+    Private Sub talvovex_keydown_pic_panel_no3()
         Call sentaku_sub(talvovex_key)
         Select Case talvovex_key
             Case Keys.Left
@@ -935,7 +935,7 @@ Partial Public Class talvovex
             Case Else
         End Select
     End Sub
-    Private Sub talvovex_keydown_pic_penel_no4()
+    Private Sub talvovex_keydown_pic_panel_no4()
         Call sentaku_sub(talvovex_key)
         Select Case talvovex_key
             Case Keys.Up
@@ -955,7 +955,7 @@ Partial Public Class talvovex
             Case Else
         End Select
     End Sub
-    Private Sub talvovex_keydown_pic_penel_no5()
+    Private Sub talvovex_keydown_pic_panel_no5()
         Call sentaku_sub(talvovex_key)
         Select Case talvovex_key
             Case Keys.Left
@@ -981,7 +981,7 @@ Partial Public Class talvovex
             Case Else
         End Select
     End Sub
-    Private Sub talvovex_keydown_pic_penel_no6()
+    Private Sub talvovex_keydown_pic_panel_no6()
         Call sentaku_sub(talvovex_key)
         Select Case talvovex_key
             Case Keys.Enter
@@ -993,7 +993,7 @@ Partial Public Class talvovex
             Case Else
         End Select
     End Sub
-    Private Sub talvovex_keydown_pic_penel_no7()
+    Private Sub talvovex_keydown_pic_panel_no7()
         Call sentaku_sub(talvovex_key)
         Select Case talvovex_key
             Case Keys.Left

@@ -10,7 +10,7 @@ Partial Public Class talvovex
     ''' The digits in rtn100 follow the reel_yotei_set calls below: set1 for reel 1, set0 for reels
     ''' 2 and 3.
     ''' </summary>
-    Private Sub reel2_stop1_rtn100_atari_hihkikomi_sub()
+    Private Sub reel2_stop1_rtn100_atari_hikikomi_sub()
 
         '*****************************************
         '１リール停止２拍子１ビットジャックした場合
@@ -237,7 +237,7 @@ Partial Public Class talvovex
 
     End Sub
 
-    Private Sub reel3_stop1_rtn100_atari_hihkikomi_sub()
+    Private Sub reel3_stop1_rtn100_atari_hikikomi_sub()
         '*****************************************
         '３リール停止１リール１ビットジャックした場合
         'の当たり引き込み抽選設定

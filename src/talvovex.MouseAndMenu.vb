@@ -6,7 +6,7 @@ Partial Public Class talvovex
 #Region "talvovex_KeyDown"
 
 #Region "pic_panel_no8"
-    Private Sub talvovex_keydown_pic_penel_no8()              'pic_panel_no8のキーダウン
+    Private Sub talvovex_keydown_pic_panel_no8()              'pic_panel_no8のキーダウン
         ' Settings only change while dengen_no is 0; the mouse and hover handlers for this panel
         ' use the same check.
         If (dengen_no = 0) Then

@@ -80,12 +80,12 @@ Partial Public Class talvovex
                 reel_jyoutai_set()
 
                 ' The position one ahead wraps from 21 to 1; a planned 21 checks position 1.
-                Dim next_ichichi = reel_ichi_yotei(reel_no) + 1
-                If next_ichichi > 21 Then
-                    next_ichichi = 1
+                Dim next_ichi = reel_ichi_yotei(reel_no) + 1
+                If next_ichi > 21 Then
+                    next_ichi = 1
                 End If
 
-                If reel_jac(reel_no, next_ichichi) = 1 Then
+                If reel_jac(reel_no, next_ichi) = 1 Then
                     reel_teishi_no_set()
                     reel_flg = 1
                 Else
@@ -126,13 +126,13 @@ Partial Public Class talvovex
                 reel_jyoutai_set()
 
                 ' Same wrap as in the pull-in: a planned 21 looks at position 1.
-                Dim next_ichichi = reel_ichi_yotei(reel_no) + 1
-                If next_ichichi > 21 Then
-                    next_ichichi = 1
+                Dim next_ichi = reel_ichi_yotei(reel_no) + 1
+                If next_ichi > 21 Then
+                    next_ichi = 1
                 End If
 
                 '１つ先にJACがなそで、jacを弾く場合
-                If reel_jac(reel_no, next_ichichi) = 0 Then
+                If reel_jac(reel_no, next_ichi) = 0 Then
                     reel_teishi_no_set()
                     reel_flg = 1
                 Else

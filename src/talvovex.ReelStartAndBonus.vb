@@ -24,7 +24,7 @@ Partial Public Class talvovex
                     auto_play_stop_ichi_set()
                 Else
                     If jac_game_flg = 0 Then
-                        reel_start_hentei_big()
+                        reel_start_hantei_big()
                         auto_play_stop_ichi_set()
                     End If
                 End If
@@ -220,7 +220,7 @@ Partial Public Class talvovex
     ''' big_jacin threshold for the current JAC number. big_jacin 99 means not yet set, so that
     ''' threshold cannot be met.
     ''' </summary>
-    Private Sub reel_start_hentei_big()
+    Private Sub reel_start_hantei_big()
         big_koyaku_cnt += 1
         yakujyoutai_no = 4
         Select Case jacin_cnt + 1
@@ -880,7 +880,7 @@ Partial Public Class talvovex
 
             Array.Clear(flg_panelue_uma_led, 1, 10)
             If atari_no = 1 Then
-                ' flg_big280 is read by reel_start_hentei_big on the third JAC-in stage.
+                ' flg_big280 is read by reel_start_hantei_big on the third JAC-in stage.
                 If jacin_cnt = 2 Then
                     If maisu_bonus_out - maisu_bonus_in >= 280 Then
                         flg_big280 = 1

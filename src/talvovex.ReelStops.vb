@@ -485,7 +485,7 @@ Partial Public Class talvovex
     End Sub
     Private Sub reel2_stop1_rtn100()
         If reel_teishi_flg(1) <> 1 OrElse reel_teishi_flg(3) <> 0 Then Exit Sub
-        reel2_stop1_rtn100_atari_hihkikomi_sub()
+        reel2_stop1_rtn100_atari_hikikomi_sub()
         If reel_teishi_no(2) <> 0 Then Exit Sub
         reel_yotei_set_rnd()
         reel_teishi_no_set()
@@ -526,7 +526,7 @@ Partial Public Class talvovex
     End Sub
     Private Sub reel3_stop1_rtn100()
         If reel_teishi_flg(1) <> 1 OrElse reel_teishi_flg(2) <> 0 Then Exit Sub
-        reel3_stop1_rtn100_atari_hihkikomi_sub()
+        reel3_stop1_rtn100_atari_hikikomi_sub()
         If reel_teishi_no(3) <> 0 Then Exit Sub
         reel_yotei_set_rnd()
         reel_teishi_no_set()
