@@ -124,27 +124,21 @@ Partial Public Class talvovex
     ''' </summary>
     Private Sub space_play_stop_button_sub()
         Dim loop1 As Integer
-        Dim loop2 As Integer
-        Dim loop3 As Integer
-        Dim loop4 As Integer
-        loop3 = loop_start(flg_stop_jyunjyo)
-        loop1 = loop_end(flg_stop_jyunjyo)
-        loop2 = loop_step(flg_stop_jyunjyo)
-        For loop4 = loop3 To loop1 Step loop2
-            If reel_teishi_flg(loop4) <> 0 Then
+        For loop1 = loop_start(flg_stop_jyunjyo) To loop_end(flg_stop_jyunjyo) Step loop_step(flg_stop_jyunjyo)
+            If reel_teishi_flg(loop1) <> 0 Then
                 Continue For
             End If
-            If reel_teishi_no(loop4) <> 0 Then
+            If reel_teishi_no(loop1) <> 0 Then
                 Continue For
             End If
-            flg_stop_button(loop4) = 1
-            stop_button_reel_no = loop4
+            flg_stop_button(loop1) = 1
+            stop_button_reel_no = loop1
             Call stop_button_on_set()
             ' Setting the counter to the loop end makes Next step past it. So each Space presses
             ' the stop button of only the first reel in the flg_stop_jyunjyo order that is still
             ' turning and has no reel_teishi_no.
-            loop4 = loop_end(flg_stop_jyunjyo)
-        Next loop4
+            loop1 = loop_end(flg_stop_jyunjyo)
+        Next loop1
     End Sub
     Private Sub auto_play()
         Call auto_play_modori()
@@ -267,30 +261,24 @@ Partial Public Class talvovex
     End Sub
     Private Sub auto_play_reel_stop()
         Dim loop1 As Integer
-        Dim loop2 As Integer
-        Dim loop3 As Integer
-        Dim loop4 As Integer
         With stop_w19
-            loop1 = loop_start(flg_stop_jyunjyo)
-            loop3 = loop_end(flg_stop_jyunjyo)
-            loop2 = loop_step(flg_stop_jyunjyo)
-            For loop4 = loop1 To loop3 Step loop2
-                If reel_teishi_flg(loop4) <> 0 Then
+            For loop1 = loop_start(flg_stop_jyunjyo) To loop_end(flg_stop_jyunjyo) Step loop_step(flg_stop_jyunjyo)
+                If reel_teishi_flg(loop1) <> 0 Then
                     Continue For
                 End If
                 If .ElapsedMilliseconds > 250 Then
                     ' A reel is stopped only when its position equals its auto_play_ichi target.
                     ' If the reel never shows that value, this path never stops it.
-                    If reel_ichi(loop4) = auto_play_ichi(loop4) Then
-                        Call auto_play_stop_button_sub(loop4)
+                    If reel_ichi(loop1) = auto_play_ichi(loop1) Then
+                        Call auto_play_stop_button_sub(loop1)
                         .Restart()
                     End If
                 End If
                 ' Forcing the counter to the loop end means only the first unstopped reel in the
                 ' order is ever checked. Later reels wait even if they already sit on their
                 ' target, so reels stop one at a time in order.
-                loop4 = loop_end(flg_stop_jyunjyo)
-            Next loop4
+                loop1 = loop_end(flg_stop_jyunjyo)
+            Next loop1
         End With
     End Sub
     ''' <summary>
