@@ -22,7 +22,7 @@ Partial Public Class talvovex
     End Sub
     Private Sub reel_sakusei_reel_hairetsu()
         With reel_gra_moto
-            For jjjj As Integer = 1 To 3
+            For reel As Integer = 1 To 3
                 .Clear(Color.White)
                 reel_moto_no = 5
                 ' 26 cells of 44 px fill the 1144 px strip: symbols 4 down to 1, then 21 down to
@@ -33,14 +33,14 @@ Partial Public Class talvovex
                     If reel_moto_no < 1 Then reel_moto_no = 21
                     ' A 1 in reel_jac shows this reel's JAC picture in place of the reel_egara
                     ' symbol.
-                    If reel_jac(jjjj, reel_moto_no) = 1 Then
-                        .DrawImage(reel_egara_jac(jjjj), 0, (i - 1) * 44, 61, 44)
+                    If reel_jac(reel, reel_moto_no) = 1 Then
+                        .DrawImage(reel_egara_jac(reel), 0, (i - 1) * 44, 61, 44)
                     Else
-                        .DrawImage(reel_egara_bmp(reel_egara(jjjj, reel_moto_no)), 0, (i - 1) * 44, 61, 44)
+                        .DrawImage(reel_egara_bmp(reel_egara(reel, reel_moto_no)), 0, (i - 1) * 44, 61, 44)
                     End If
                 Next
                 ' A copy is kept because reel_moto_bmp is cleared and redrawn for the next reel.
-                reel_bmp_moto(jjjj) = New Bitmap(reel_moto_bmp)
+                reel_bmp_moto(reel) = New Bitmap(reel_moto_bmp)
             Next
         End With
     End Sub
@@ -50,15 +50,15 @@ Partial Public Class talvovex
         Dim dotx2 As Double
         Dim synuuke As Double
         Dim henkan As Integer
-        For iiii As Integer = 0 To 1
-            If iiii = 0 Then
+        For meian As Integer = 0 To 1
+            If meian = 0 Then
                 dotx1 = 0
             Else
                 ' Set 1 adds 190 to every row, so it comes out far darker than set 0.
                 dotx1 = 190
             End If
             henkan = 180
-            For jjjj As Integer = 1 To 3
+            For reel As Integer = 1 To 3
                 dotx2 = 8
                 ' Rows 0 to 17 get 8, and from row 18 each row adds 0.8, giving 8.8 at row 18 and
                 ' 113.6 at row 149.
@@ -68,20 +68,20 @@ Partial Public Class talvovex
                         dotx2 = dotx2 + 0.8
                     End If
                     For kk As Integer = 0 To 60
-                        reel_koma_bitmap(k, kk, jjjj, iiii) = CInt(Math.Round(synuuke))
+                        reel_koma_bitmap(k, kk, reel, meian) = CInt(Math.Round(synuuke))
                     Next
                 Next
                 For k As Integer = 75 To 149
                     synuuke = dotx1 + dotx2
                     dotx2 = dotx2 + 0.8
                     For kk As Integer = 0 To 60
-                        reel_koma_bitmap(k, kk, jjjj, iiii) = CInt(Math.Round(synuuke))
+                        reel_koma_bitmap(k, kk, reel, meian) = CInt(Math.Round(synuuke))
                     Next
                 Next
                 ' Rows 0 to 16 get a further 180 across the full width.
                 For k As Integer = 0 To 16
                     For kk As Integer = 0 To 60
-                        reel_koma_bitmap(k, kk, jjjj, iiii) += CInt(Math.Round(henkan))
+                        reel_koma_bitmap(k, kk, reel, meian) += henkan
                     Next
                 Next
                 dotx2 = 0
@@ -90,20 +90,20 @@ Partial Public Class talvovex
                     ' column 2 below reaches 139.2 at row 17.
                     dotx2 = dotx2 + henkan / 75
                     For kk As Integer = 3 To 3
-                        reel_koma_bitmap(k, kk, jjjj, iiii) += CInt(Math.Round(dotx2))
+                        reel_koma_bitmap(k, kk, reel, meian) += CInt(Math.Round(dotx2))
                     Next
                 Next
                 dotx2 = 0
                 For k As Integer = 74 To 17 Step -1
                     dotx2 = dotx2 + henkan / 75
                     For kk As Integer = 2 To 2
-                        reel_koma_bitmap(k, kk, jjjj, iiii) += CInt(Math.Round(dotx2))
+                        reel_koma_bitmap(k, kk, reel, meian) += CInt(Math.Round(dotx2))
                     Next
                 Next
                 ' Columns 0 and 1 get 180 from row 17 downward, continuing the top band.
                 For k As Integer = 74 To 17 Step -1
                     For kk As Integer = 0 To 1
-                        reel_koma_bitmap(k, kk, jjjj, iiii) += CInt(Math.Round(henkan))
+                        reel_koma_bitmap(k, kk, reel, meian) += henkan
                     Next
                 Next
                 dotx2 = 0
@@ -112,19 +112,19 @@ Partial Public Class talvovex
                 For k As Integer = 113 To 149
                     dotx2 = dotx2 + henkan / 75
                     For kk As Integer = 3 To 3
-                        reel_koma_bitmap(k, kk, jjjj, iiii) += CInt(Math.Round(dotx2))
+                        reel_koma_bitmap(k, kk, reel, meian) += CInt(Math.Round(dotx2))
                     Next
                 Next
                 dotx2 = 0
                 For k As Integer = 75 To 149
                     dotx2 = dotx2 + henkan / 75
                     For kk As Integer = 2 To 2
-                        reel_koma_bitmap(k, kk, jjjj, iiii) += CInt(Math.Round(dotx2))
+                        reel_koma_bitmap(k, kk, reel, meian) += CInt(Math.Round(dotx2))
                     Next
                 Next
                 For k As Integer = 75 To 149
                     For kk As Integer = 0 To 1
-                        reel_koma_bitmap(k, kk, jjjj, iiii) += CInt(Math.Round(henkan))
+                        reel_koma_bitmap(k, kk, reel, meian) += henkan
                     Next
                 Next
             Next
@@ -132,39 +132,39 @@ Partial Public Class talvovex
     End Sub
     Private Sub reel_sakusei_koma_lockbits()
         With reel_gra_reel
-            ' This local shadows the field and selects mask set 0 or 1.
-            For reel_moto_no As Integer = 0 To 1
-                For jjjj As Integer = 1 To 3
+            ' Mask set 0 or 1, the brightness that meian_no picks when the reels are drawn.
+            For meian As Integer = 0 To 1
+                For reel As Integer = 1 To 3
                     For i As Integer = 1 To 21
                         For j As Integer = 1 To 44
                             ' The strip is drawn at y = j + 10 - (23 - i) * 44, so i = 1, j = 1
                             ' puts it at -957 and i = 21, j = 44 at -34; every offset covers rows
                             ' 0 to 149, so each frame repaints the whole masked area and the
                             ' previous frame's darkening is not compounded.
-                            .DrawImage(reel_bmp_moto(jjjj), 0, (23 - i) * 44 * -1 + j + 10, 61, 1144)
+                            .DrawImage(reel_bmp_moto(reel), 0, (23 - i) * 44 * -1 + j + 10, 61, 1144)
                             Dim Bmp1 As BitmapData = reel_koma_bmp.LockBits(New Rectangle(0, 0, reel_koma_bmp.Width, reel_koma_bmp.Height), System.Drawing.Imaging.ImageLockMode.ReadWrite, reel_koma_bmp.PixelFormat)
                             Dim p1 As IntPtr = Bmp1.Scan0
                             Dim b1(Bmp1.Stride * reel_koma_bmp.Height - 1) As Byte
                             System.Runtime.InteropServices.Marshal.Copy(p1, b1, 0, b1.Length)
-                            For kdot As Integer = 0 To 149
-                                For kdot1 As Integer = 0 To 60
-                                    color_dot = reel_koma_bitmap(kdot, kdot1, jjjj, reel_moto_no)
+                            For k As Integer = 0 To 149
+                                For kk As Integer = 0 To 60
+                                    color_dot = reel_koma_bitmap(k, kk, reel, meian)
                                     If color_dot <> 0 Then
                                         ' This assumes 4 bytes per pixel, so reel_koma_bmp must be
                                         ' a 32 bpp format at least 61 by 150; only the first three
                                         ' bytes of each pixel are darkened.
-                                        Dim bbb As Integer = kdot * Bmp1.Stride + kdot1 * 4
+                                        Dim offset As Integer = k * Bmp1.Stride + kk * 4
                                         ' Because the result is clamped at 0, any mask value of
                                         ' 255 or more turns the pixel black.
-                                        Dim colors1 As Integer = b1(bbb) - color_dot
+                                        Dim colors1 As Integer = b1(offset) - color_dot
                                         If colors1 < 0 Then colors1 = 0
-                                        b1(bbb) = CByte(colors1)
-                                        colors1 = b1(bbb + 1) - color_dot
+                                        b1(offset) = CByte(colors1)
+                                        colors1 = b1(offset + 1) - color_dot
                                         If colors1 < 0 Then colors1 = 0
-                                        b1(bbb + 1) = CByte(colors1)
-                                        colors1 = b1(bbb + 2) - color_dot
+                                        b1(offset + 1) = CByte(colors1)
+                                        colors1 = b1(offset + 2) - color_dot
                                         If colors1 < 0 Then colors1 = 0
-                                        b1(bbb + 2) = CByte(colors1)
+                                        b1(offset + 2) = CByte(colors1)
                                     End If
                                 Next
                             Next
@@ -173,7 +173,7 @@ Partial Public Class talvovex
                             .Flush()
                             ' This is copied because reel_koma_bmp is overwritten by the next
                             ' offset.
-                            bitmap_reel(jjjj, i, j, reel_moto_no) = New Bitmap(reel_koma_bmp)
+                            bitmap_reel(reel, i, j, meian) = New Bitmap(reel_koma_bmp)
                         Next
                     Next
                 Next
