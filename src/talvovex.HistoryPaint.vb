@@ -39,7 +39,7 @@ Partial Public Class talvovex
     Private Sub rireki_data_hyouji_sub()
         Dim mybuffer As System.Drawing.Graphics
         Dim rireki_tounyu_color(4) As System.Drawing.Brush, buf_color As System.Drawing.Brush
-        Dim i, iii As Integer
+        Dim i, rireki_no As Integer
         Dim buf_str As String, buf_int As Integer
         Dim btm As System.Drawing.Bitmap
 
@@ -84,26 +84,26 @@ Partial Public Class talvovex
             ' Row i of the page shows table record page_pointer + i - 1, so a pointer of 1 shows
             ' records 1 to 20. Rows past rireki_hyouji_cnt stay blank, and the table is read from
             ' index 1 upward.
-            iii = rireki_hyouji_page_pointer + i - 1
-            If iii <= rireki_hyouji_cnt Then
+            rireki_no = rireki_hyouji_page_pointer + i - 1
+            If rireki_no <= rireki_hyouji_cnt Then
                 ' Str leaves a leading space for positive numbers, and Right pads to 5 characters
                 ' to right-align the record number.
-                mybuffer.DrawString(Strings.Right(Space(5) & Str(iii), 5), font_9, Brushes.White, 8, ((i + 3) * 12) + 1 + 10 + hyouji_y)
+                mybuffer.DrawString(Strings.Right(Space(5) & Str(rireki_no), 5), font_9, Brushes.White, 8, ((i + 3) * 12) + 1 + 10 + hyouji_y)
                 ' The record icon is drawn only when column 6 is 1 or 2, which are the first
                 ' indices used into bitmap_rireki_egara.
-                If Val(rireki_hyouji_table(iii, 6)) >= 1 And Val(rireki_hyouji_table(iii, 6)) <= 2 Then
-                    btm = New Bitmap(bitmap_rireki_egara(Val(rireki_hyouji_table(iii, 6)), meian_no))
+                If Val(rireki_hyouji_table(rireki_no, 6)) >= 1 And Val(rireki_hyouji_table(rireki_no, 6)) <= 2 Then
+                    btm = New Bitmap(bitmap_rireki_egara(Val(rireki_hyouji_table(rireki_no, 6)), meian_no))
                     mybuffer.DrawImage(btm, 48, ((i + 3) * 12) + 10 + hyouji_y, 14, 11)
                     btm.Dispose()
                 End If
-                If Val(rireki_hyouji_table(iii, 2)) < 0 Then
+                If Val(rireki_hyouji_table(rireki_no, 2)) < 0 Then
                     buf_color = Brushes.Red
                 Else
                     buf_color = Brushes.White
                 End If
                 ' This assignment converts the cell text straight to Integer rather than through
                 ' Val, so the cell must hold integer text for the conversion to succeed.
-                buf_int = rireki_hyouji_table(iii, 2)
+                buf_int = rireki_hyouji_table(rireki_no, 2)
                 ' "#,0" adds thousands separators, so 12345 becomes "12,345".
                 buf_str = buf_int.ToString("#,0")
                 ' Strings.Right keeps only the last 9 characters, right-aligning shorter text.
@@ -111,57 +111,57 @@ Partial Public Class talvovex
                 ' "1,000,000".
                 mybuffer.DrawString(Strings.Right(Space(9) & buf_str, 9), font_9, buf_color, 71, ((i + 3) * 12) + 1 + 10 + hyouji_y)
 
-                If Val(rireki_hyouji_table(iii, 7)) < 0 Then
+                If Val(rireki_hyouji_table(rireki_no, 7)) < 0 Then
                     buf_color = Brushes.Red
                 Else
                     buf_color = Brushes.White
                 End If
-                buf_int = rireki_hyouji_table(iii, 7)
+                buf_int = rireki_hyouji_table(rireki_no, 7)
                 buf_str = buf_int.ToString("#,0")
                 mybuffer.DrawString(Strings.Right(Space(9) & buf_str, 9), font_9, buf_color, 125, ((i + 3) * 12) + 1 + 10 + hyouji_y)
 
-                If Val(rireki_hyouji_table(iii, 3)) < 0 Then
+                If Val(rireki_hyouji_table(rireki_no, 3)) < 0 Then
                     buf_color = Brushes.Red
                 Else
                     buf_color = Brushes.White
                 End If
-                buf_int = rireki_hyouji_table(iii, 3)
+                buf_int = rireki_hyouji_table(rireki_no, 3)
                 buf_str = buf_int.ToString("#,0")
                 mybuffer.DrawString(Strings.Right(Space(9) & buf_str, 9), font_9, buf_color, 179, ((i + 3) * 12) + 1 + 10 + hyouji_y)
 
-                buf_int = rireki_hyouji_table(iii, 4)
+                buf_int = rireki_hyouji_table(rireki_no, 4)
                 buf_str = buf_int.ToString("#,0")
                 mybuffer.DrawString(Strings.Right(Space(9) & buf_str, 9), font_9, Brushes.White, 245, ((i + 3) * 12) + 1 + 10 + hyouji_y)
 
-                buf_int = rireki_hyouji_table(iii, 5)
+                buf_int = rireki_hyouji_table(rireki_no, 5)
                 buf_str = buf_int.ToString("#,0")
                 mybuffer.DrawString(Strings.Right(Space(9) & buf_str, 9), font_9, Brushes.White, 299, ((i + 3) * 12) + 1 + 10 + hyouji_y)
 
                 ' The added-money column is drawn only on rows where it is nonzero.
-                If CInt(Val(rireki_hyouji_table(iii, 12))) <> 0 Then
-                    buf_int = rireki_hyouji_table(iii, 12)
+                If CInt(Val(rireki_hyouji_table(rireki_no, 12))) <> 0 Then
+                    buf_int = rireki_hyouji_table(rireki_no, 12)
                     buf_str = buf_int.ToString("#,0")
                     mybuffer.DrawString(Strings.Right(Space(9) & buf_str, 9), font_9, Brushes.White, 353, ((i + 3) * 12) + 1 + 10 + hyouji_y)
                 End If
 
                 ' Invested money appears on rows where money was added, and always on the first
                 ' row of the page so each page starts with a value.
-                If CInt(Val(rireki_hyouji_table(iii, 12))) <> 0 Or i = 1 Then
-                    buf_int = rireki_hyouji_table(iii, 8)
+                If CInt(Val(rireki_hyouji_table(rireki_no, 12))) <> 0 Or i = 1 Then
+                    buf_int = rireki_hyouji_table(rireki_no, 8)
                     buf_str = buf_int.ToString("#,0")
                     mybuffer.DrawString(Strings.Right(Space(9) & buf_str, 9), font_9, Brushes.White, 407, ((i + 3) * 12) + 1 + 10 + hyouji_y)
                 End If
 
-                buf_int = rireki_hyouji_table(iii, 9)
+                buf_int = rireki_hyouji_table(rireki_no, 9)
                 buf_str = buf_int.ToString("#,0")
                 mybuffer.DrawString(Strings.Right(Space(9) & buf_str, 9), font_9, Brushes.White, 461, ((i + 3) * 12) + 1 + 10 + hyouji_y)
 
-                If Val(rireki_hyouji_table(iii, 10)) < 0 Then
+                If Val(rireki_hyouji_table(rireki_no, 10)) < 0 Then
                     buf_color = Brushes.Red
                 Else
                     buf_color = Brushes.White
                 End If
-                buf_int = rireki_hyouji_table(iii, 10)
+                buf_int = rireki_hyouji_table(rireki_no, 10)
                 buf_str = buf_int.ToString("#,0")
                 mybuffer.DrawString(Strings.Right(Space(9) & buf_str, 9), font_9, buf_color, 515, ((i + 3) * 12) + 1 + 10 + hyouji_y)
 

@@ -93,8 +93,6 @@ Partial Public Class talvovex
         g = Nothing
     End Sub
     Private Sub control_reel_kaiten_sub()
-        Dim temp2(3) As Integer
-
         ' The elapsed time is read before the restart so reel_time_dot is the exact gap since the
         ' previous tick.
         reel_time_dot = stop_w1.ElapsedMilliseconds
