@@ -7,7 +7,7 @@ Partial Public Class talvovex
             ' Int(reel_pointer / 44) + 1 = 19 holds for pointers 792 to 835, e.g. 800 / 44 =
             ' 18.18, and 18 + 1 = 19. The flag latches once per spin because reel_start_sub clears
             ' reel_tsume.
-            If reel_tsume(i) = 0 AndAlso CInt(Int(reel_pointer(i) / 44)) + 1 = 19 Then
+            If reel_tsume(i) = 0 AndAlso Int(reel_pointer(i) / 44) + 1 = 19 Then
                 reel_tsume(i) = 1
             End If
         Next

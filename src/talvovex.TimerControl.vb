@@ -914,7 +914,7 @@ Partial Public Class talvovex
                 ' Int(Rnd() * 100) + 1 is 1..100, so each extra 125 ms is added with a 1 in 100
                 ' chance, repeatedly. The first coin waits 300 ms, later ones 125 ms, and rarely
                 ' longer.
-                If CInt(Int(Rnd() * 100)) + 1 = 1 Then
+                If Int(Rnd() * 100) + 1 = 1 Then
                     haraidashi_time = haraidashi_time + 125
                 Else
                     flg = 0

@@ -523,7 +523,7 @@ Partial Public Class talvovex
         If flg_debug = 1 Then
             file_directry = debug_directry
         Else
-            file_directry = My.Application.Info.DirectoryPath.ToString
+            file_directry = My.Application.Info.DirectoryPath
         End If
     End Sub
 
@@ -670,7 +670,7 @@ Partial Public Class talvovex
     Private Sub ver_file_write_sub()
         Dim ver_str(0) As String
 
-        ver_str(0) = ver.ToString
+        ver_str(0) = ver
 
         ' The file is a single line holding ver, written in Shift JIS like the history file.
         System.IO.File.WriteAllLines(file_directry & "\" & "ver.dat", ver_str, System.Text.Encoding.GetEncoding("shift_jis"))
